@@ -1,0 +1,2 @@
+Partial Public NotInheritable Class UC_PlayProgressBar
+End Class
