@@ -43,12 +43,65 @@ Partial Public NotInheritable Class UC_Schedule
 
         SelectionChanged(Day)
 
+        Dim DateHolder As DateTime
+        Dim NewShowID As Integer = GetShowsDatabase(True, -2, DateHolder)
+        If NewShowID <> -2 Then NewCacheCommand("UPDATE Schedule SET ShowID = @ShowID WHERE AutoNumber = @AutoNumber", "@ShowID", NewShowID, "@AutoNumber", DatabaseID).Execute()
+
+        LoadDay(Day, False)
+
     End Sub
 
     Private Sub SlotDeleteClicked(ByVal Day As Integer, DatabaseID As Long)
 
         SelectionChanged(Day)
 
+        NewCacheCommand("DELETE FROM Schedule WHERE AutoNumber = @AutoNumber", "@AutoNumber", DatabaseID).Execute()
+
+        LoadDay(Day, False)
+
+    End Sub
+
+    Private Sub LoadTimetable()
+        For Day As Integer = 1 To 7
+            Dim DayList As New UC_Schedule_List With {.Index = Day}
+            AddHandler DayList.DayClicked, AddressOf SelectionChanged
+            AddHandler DayList.AddSlotClicked, AddressOf AddNewSlotManual
+            stpDays.Children.Add(DayList)
+            LoadDay(Day, False)
+        Next
+    End Sub
+
+    Private Sub LoadDay(ByVal Day As Integer, ByVal HidePleaseWait As Boolean)
+
+        Dim DayList As UC_Schedule_List = stpDays.Children(Day - 1)
+        DayList.stpLIST.Children.Clear()
+
+        Dim SlotsRS As New ADODB.Recordset
+        SlotsRS.Open(NewCacheCommand("SELECT Schedule.AutoNumber, Schedule.ShowTime, Schedule.ShowID, Shows.ShowName, Shows.ShowDetails FROM Schedule LEFT JOIN Shows ON Shows.ShowID = Schedule.ShowID WHERE Schedule.ShowDay = @ShowDay ORDER BY Schedule.ShowTime", "@ShowDay", Day), , ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
+        Do Until SlotsRS.EOF
+            Dim Slot As New UC_Schedule_List_Item
+            Slot.ShowInfo = New ScheduleSlot With {.DatabaseID = CLng(SlotsRS.Fields(FldAutoNumber).Value), .ShowDay = Day, .StartTime = CDate(SlotsRS.Fields(FldShowTime).Value),
+                .RecShowInfo = New ShowInfo With {.ShowID = CInt(SlotsRS.Fields(FldShowID).Value), .ShowName = SlotsRS.Fields("ShowName").Value.ToString(), .ShowDetails = SlotsRS.Fields("ShowDetails").Value.ToString()}}
+            AddHandler Slot.EditClicked, AddressOf SlotEditClicked
+            AddHandler Slot.DeleteClicked, AddressOf SlotDeleteClicked
+            DayList.stpLIST.Children.Add(Slot)
+            SlotsRS.MoveNext()
+        Loop
+        SlotsRS.Close()
+
+        If HidePleaseWait Then grdPleaseWait.Visibility = Windows.Visibility.Collapsed
+
+    End Sub
+
+    Private Sub ClearSelectedDayFromDatabase()
+        NewCacheCommand("DELETE FROM Schedule WHERE ShowDay = @ShowDay", "@ShowDay", SelectedDay).Execute()
+    End Sub
+
+    ' Shows the overlay and lets it draw before the work goes on.
+    Private Sub ShowPLEASEWAIT()
+        grdPleaseWait.Visibility = Windows.Visibility.Visible
+        Dispatcher.Invoke(Sub()
+                          End Sub, Windows.Threading.DispatcherPriority.Background)
     End Sub
 
     Private Sub SelectionChanged(ByVal NewSelection As Integer)

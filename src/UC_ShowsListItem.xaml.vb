@@ -27,4 +27,9 @@ Partial Public NotInheritable Class UC_ShowsListItem
         RaiseEvent DeleteClicked(m_show.ShowID)
     End Sub
 
+    Private Sub UpdateVisuals()
+        lblTitle.Text = m_show.ShowName
+        lblDetails.Text = m_show.ShowDetails
+    End Sub
+
 End Class
