@@ -229,11 +229,11 @@ Partial Public NotInheritable Class UC_Schedule
             SelectRS.Fields(FldShowDay).Value = selDay
             SelectRS.Update()
             Dim NewID As Object = SelectRS.Fields(FldAutoNumber).Value
-            SelectRS.Close()
             AllOK = CInt(NewID)
         Else
             AllOK = -1
         End If
+        SelectRS.Close()
 
         Return AllOK
     End Function
