@@ -63,7 +63,7 @@ Partial Public NotInheritable Class UC_PlayProgressBar
            
         End Set
     End Property
-    Public Property OutPoin() As Long
+    Public Property OutPoint() As Long
         Get
             Return m_OutPoint
         End Get
