@@ -116,18 +116,18 @@ Partial Public NotInheritable Class UC_Schedule
         cmdCopyDay.IsEnabled = True
     End Sub
 
-    Private Function GetShowDescrption(ByVal ShowID As Integer) As String
-        Dim Descrption As String = String_PLEASE_CHOOSE
+    Private Function GetShowDescription(ByVal ShowID As Integer) As String
+        Dim Description As String = String_PLEASE_CHOOSE
         Select Case ShowID
             Case Is = -1
-                Descrption = ""
+                Description = ""
             Case Is = 0
-                Descrption = ""
+                Description = ""
             Case Else
-                Descrption = ""
+                Description = ""
         End Select
-        Descrption = Descrption & ""
-        Return Descrption
+        Description = Description & ""
+        Return Description
     End Function
 
     Private Sub cmdSplitHour_ButtonClicked(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles cmdSplitHour.ButtonClicked
