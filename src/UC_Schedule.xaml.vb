@@ -144,8 +144,6 @@ Partial Public NotInheritable Class UC_Schedule
 
         ClearSelectedDayFromDatabase()
 
-        Dim SelectedListObject As UC_Schedule_List = SelectedDayListObject()
-
         ShowPLEASEWAIT()
 
         Dim n As Integer
@@ -179,8 +177,6 @@ Partial Public NotInheritable Class UC_Schedule
         If MsgBoxResult = Windows.MessageBoxResult.No Then Exit Sub
 
         ClearSelectedDayFromDatabase()
-
-        Dim SelectedListObject As UC_Schedule_List = SelectedDayListObject()
 
         ShowPLEASEWAIT()
 
@@ -228,8 +224,7 @@ Partial Public NotInheritable Class UC_Schedule
             SelectRS.Fields(FldShowID).Value = ShowID
             SelectRS.Fields(FldShowDay).Value = selDay
             SelectRS.Update()
-            Dim NewID As Object = SelectRS.Fields(FldAutoNumber).Value
-            AllOK = CInt(NewID)
+            AllOK = CInt(SelectRS.Fields(FldAutoNumber).Value)
         Else
             AllOK = -1
         End If
@@ -253,7 +248,6 @@ Partial Public NotInheritable Class UC_Schedule
         For Day = 1 To 7
             SelectedDay = Day
             ClearSelectedDayFromDatabase()
-            Dim SelectedListObject As UC_Schedule_List = SelectedDayListObject()
             Dim n As Integer
             For n = 0 To 23
                 AddNewTimeSlot(SelectedDay, DateAdd(DateInterval.Hour, n, Date.MinValue), 0)
@@ -285,7 +279,6 @@ Partial Public NotInheritable Class UC_Schedule
         For Day = 1 To 7
             SelectedDay = Day
             ClearSelectedDayFromDatabase()
-            Dim SelectedListObject As UC_Schedule_List = SelectedDayListObject()
             Dim n As Integer
             For n = 0 To 22 Step 2
                 AddNewTimeSlot(SelectedDay, DateAdd(DateInterval.Hour, n, Date.MinValue), 0)
@@ -328,7 +321,7 @@ Partial Public NotInheritable Class UC_Schedule
         CopyBuffer = New Collection
 
         For Each curItem As UC_Schedule_List_Item In SelectedListObject.stpLIST.Children
-            CopyBuffer.Add(curItem, , , )
+            CopyBuffer.Add(curItem)
             SaveDEBUG("" & curItem.ShowInfo.RecShowInfo.ShowName)
         Next
 
@@ -342,7 +335,7 @@ Partial Public NotInheritable Class UC_Schedule
         ClearSelectedDayFromDatabase()
 
         For Each curItem As UC_Schedule_List_Item In CopyBuffer
-            AddNewTimeSlot(SelectedDay, curItem.ShowInfo.StartTime, CInt(curItem.ShowInfo.RecShowInfo.ShowID))
+            AddNewTimeSlot(SelectedDay, curItem.ShowInfo.StartTime, curItem.ShowInfo.RecShowInfo.ShowID)
         Next
 
         ShowPLEASEWAIT()
@@ -367,7 +360,7 @@ Partial Public NotInheritable Class UC_Schedule
             SelectedDay = Day
             ClearSelectedDayFromDatabase()
             For Each curItem As UC_Schedule_List_Item In CopyBuffer
-                AddNewTimeSlot(SelectedDay, curItem.ShowInfo.StartTime, CInt(curItem.ShowInfo.RecShowInfo.ShowID))
+                AddNewTimeSlot(SelectedDay, curItem.ShowInfo.StartTime, curItem.ShowInfo.RecShowInfo.ShowID)
             Next
             If Day <> 7 Then
                 LoadDay(SelectedDay, False)
